@@ -14,7 +14,7 @@ Imports System.Windows.Forms
 ''' panel area. When several panels are open at once the box widens to hold them all.
 ''' </summary>
 <DesignerCategory("Code")>
-<DefaultEvent(NameOf(SelectionChanged))>
+<DefaultEvent(NameOf(SlideBox.SelectionChanged))>
 Public Class SlideBox : Inherits UserControl
 
     Public Enum Edges
@@ -441,7 +441,8 @@ Public Class SlideBox : Inherits UserControl
 
         ' Foot tabs start from the strip's bottom but never above the end of the top tabs. In
         ' a strip too short for every tab they spill past its bottom instead of overlapping.
-        Dim Bottom As Integer = Math.Max(Y, Strip.ClientSize.Height - 4)
+        Dim Bottom As Integer = Math.Max(Y - 4 + MyPanels.Where(Function(X As SlidePanel) X.AtEnd).Sum(Function(X As SlidePanel) X.Tab.PreferredExtent + 4),
+                                         Strip.ClientSize.Height - 4)
         ' Foot tabs are placed last-first from the bottom upward, so they still read in list
         ' order from top to bottom.
         For Each Panel As SlidePanel In MyPanels.Where(Function(X As SlidePanel) X.AtEnd).Reverse()

@@ -122,7 +122,7 @@ Public Class AlbumCover
         Set(Value As Integer)
             ' The value is clamped before the comparison, so out-of-range values that clamp to
             ' the current value cause no rebuild.
-            Value = Math.Clamp(Value, 0, 100)
+            Value = Math.Max(0, Math.Min(100, Value))
             If _Darken <> Value Then
                 _Darken = Value
                 Rebuild()
@@ -249,6 +249,17 @@ Public Class AlbumCover
     Public Function Render() As Image
         Using Composed As New Bitmap(Width, Height)
             DrawToBitmap(Composed, New Rectangle(0, 0, Width, Height))
+            ' Under Mono, DrawToBitmap leaves out the child controls, so each visible line is
+            ' drawn on again at its place. On Windows that gives the same pixels again.
+            Using G As Graphics = Graphics.FromImage(Composed)
+                For Each Line As ShadowLabel In {Artist, Collection, Album}
+                    If Not Line.Visible Then Continue For
+                    Using Drawn As New Bitmap(Line.Width, Line.Height)
+                        Line.DrawToBitmap(Drawn, New Rectangle(0, 0, Line.Width, Line.Height))
+                        G.DrawImage(Drawn, New Rectangle(Line.Location, Line.Size))
+                    End Using
+                Next
+            End Using
             ' A copy is returned because Composed is disposed when the Using block ends. The
             ' caller owns the result.
             If Width = CoverSize AndAlso Height = CoverSize Then Return New Bitmap(Composed)

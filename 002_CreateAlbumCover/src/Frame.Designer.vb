@@ -505,6 +505,7 @@ Partial Class Frame
         Me.Controls.Add(Me.grp_Album)
         Me.Controls.Add(Me.grp_Collection)
         Me.Controls.Add(Me.grp_Artist)
+        Me.Font = New System.Drawing.Font("Segoe UI", 9.0!)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
         Me.MaximizeBox = False
         Me.Name = "Frame"

@@ -29,6 +29,9 @@ Public Class Frame
 
     Public Sub New(Args As CommandLineArgs)
         InitializeComponent
+        ' A font with other metrics than the designer's scales the form unevenly, as under Mono;
+        ' the cover is kept square at its own size.
+        Cover.Size = New Size(AlbumCover.CoverSize, AlbumCover.CoverSize)
         Startup = Args
         Icon = AppIcon
     End Sub
@@ -144,7 +147,7 @@ Public Class Frame
                     BackdropPath = String.Empty
                 End If
                 ' Clamped like the line positions; a stored 150 becomes 100.
-                trk_Darken.Value = Math.Clamp(Store.IntValue("Backdrop.Darken", trk_Darken.Value), trk_Darken.Minimum, trk_Darken.Maximum)
+                trk_Darken.Value = Math.Max(trk_Darken.Minimum, Math.Min(trk_Darken.Maximum, Store.IntValue("Backdrop.Darken", trk_Darken.Value)))
                 txt_Artist.Text = Store.Value("Artist.Text")
                 txt_Collection.Text = Store.Value("Collection.Text")
                 txt_Album.Text = Store.Value("Album.Text")
@@ -174,10 +177,10 @@ Public Class Frame
         Shadow.Checked = Store.BoolValue($"{Name}.Shadow", Shadow.Checked)
         ' SelectedIndex outside -1 to Items.Count - 1 throws, so a stored index is clamped first;
         ' a stored -1 or 7 becomes 0 (Left) or 2 (Right).
-        Align.SelectedIndex = Math.Clamp(Store.IntValue($"{Name}.Align", Align.SelectedIndex), 0, Align.Items.Count - 1)
+        Align.SelectedIndex = Math.Max(0, Math.Min(Align.Items.Count - 1, Store.IntValue($"{Name}.Align", Align.SelectedIndex)))
         ' Setting a TrackBar's Value outside Minimum..Maximum throws, so a stored Y is clamped to
         ' 0..460 before it is applied.
-        Position.Value = Math.Clamp(Store.IntValue($"{Name}.Y", Position.Value), Position.Minimum, Position.Maximum)
+        Position.Value = Math.Max(Position.Minimum, Math.Min(Position.Maximum, Store.IntValue($"{Name}.Y", Position.Value)))
     End Sub
 
     Private Sub SaveSettings()
@@ -234,7 +237,7 @@ Public Class Frame
         If Startup.Has("Album") Then txt_Album.Text = Startup("Album")
         If Startup.Has("Layout") Then SelectLayout(ParsedLayout(Startup("Layout"), Cover.PhotoLayout))
         If Startup.Has("Backdrop") Then ApplyBackdrop(Startup("Backdrop"))
-        If Startup.Has("Darken") Then trk_Darken.Value = Math.Clamp(Startup.IntValue("Darken", trk_Darken.Value), trk_Darken.Minimum, trk_Darken.Maximum)
+        If Startup.Has("Darken") Then trk_Darken.Value = Math.Max(trk_Darken.Minimum, Math.Min(trk_Darken.Maximum, Startup.IntValue("Darken", trk_Darken.Value)))
     End Sub
 
     ''' <summary>Does a job from the command line, instead of the window.</summary>
@@ -659,8 +662,7 @@ Public Class Frame
 
     Private Sub cmd_Folder_Click(sender As Object, e As EventArgs) Handles cmd_Folder.Click
         Using Picker As New FolderBrowserDialog With {
-            .Description = "Choose a folder whose subfolders are albums.",
-            .UseDescriptionForTitle = True
+            .Description = "Choose a folder whose subfolders are albums."
         }
             If Picker.ShowDialog(Me) <> DialogResult.OK Then Return
             Dim Collection As New IO.DirectoryInfo(Picker.SelectedPath)

@@ -24,9 +24,8 @@ Friend Module Program
             Exit Sub
         End If
 
-        ' These three calls must come before any form is created.
+        ' These two calls must come before any form is created.
         ' SetCompatibleTextRenderingDefault throws once a window exists.
-        Application.SetHighDpiMode(HighDpiMode.SystemAware)
         Application.EnableVisualStyles()
         Application.SetCompatibleTextRenderingDefault(False)
 
@@ -89,7 +88,7 @@ Friend Module Program
             "  -Help, -?           This text." & vbCrLf & vbCrLf &
             "Without -Output or -Batch the editor opens, holding whatever you passed." & vbCrLf & vbCrLf &
             "The editor remembers its whole state between runs in" & vbCrLf &
-            "HKCU\Software\Zenratro\Create Album Cover: fonts, colors, the three lines of" & vbCrLf &
+            "HKCU\Software\Namtira\Create Album Cover: fonts, colors, the three lines of" & vbCrLf &
             "text, their positions, layout, backdrop and the photo itself. So set the look up" & vbCrLf &
             "once in the editor and the headless switches above follow it, overriding only" & vbCrLf &
             "what you name. A photo or backdrop image that has moved since is dropped" & vbCrLf &
