@@ -33,31 +33,6 @@ Public Class ControlsTests
     End Sub
 
     <Fact>
-    Public Sub WallpaperShowsThroughAtTheOpacity()
-        Using Wallpaper As New Bitmap(8, 8)
-            Using G As Graphics = Graphics.FromImage(Wallpaper)
-                G.Clear(Color.Red)
-            End Using
-            Using Window As New Form With {.BackgroundImage = Wallpaper, .ShowInTaskbar = False}
-                Dim Panel As New Panel With {.Location = New Point(30, 20), .Size = New Size(40, 30), .BackColor = Color.Blue}
-                Window.Controls.Add(Panel)
-                Window.Show()
-                For Each Opacity As Integer In {0, 50, 100}
-                    Using Picture As New Bitmap(40, 30), G As Graphics = Graphics.FromImage(Picture)
-                        WallpaperBackground.Paint(Panel, New PaintEventArgs(G, Panel.ClientRectangle), Opacity)
-                        Assert.True(Near(Color.FromArgb(CInt(255 - 2.55 * Opacity), 0, CInt(2.55 * Opacity)), Picture.GetPixel(10, 10), 3))
-                    End Using
-                Next
-                Window.BackgroundImage = Nothing
-                Using Picture As New Bitmap(40, 30), G As Graphics = Graphics.FromImage(Picture)
-                    WallpaperBackground.Paint(Panel, New PaintEventArgs(G, Panel.ClientRectangle), 0)
-                    Assert.True(Near(Color.Blue, Picture.GetPixel(10, 10), 0))
-                End Using
-            End Using
-        End Using
-    End Sub
-
-    <Fact>
     Public Sub AboutBoxShowsItsLinesAndClosesWithOK()
         Dim Seen As New List(Of String)
         Dim Title As String = Nothing

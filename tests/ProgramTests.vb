@@ -58,10 +58,14 @@ Public Class ProgramTests
             Assert.True(Near(Color.FromArgb(0, 128, 0), Cover.GetPixel(250, 2), 20))
             Assert.True(Near(Color.Lime, Cover.GetPixel(250, 497), 20))
             Assert.True(Near(Color.Blue, Cover.GetPixel(250, 250)))
+            Assert.True(Cover.GetPixel(250, 120).B < 40 AndAlso Cover.GetPixel(250, 380).B < 40)
             ' The artist line, white with a black shadow, in its band at the top and nowhere else.
             Assert.True(Share(Cover, Color.White, 30, 90) > 0.01)
             Assert.True(Share(Cover, Color.Black, 30, 90) > 0.005)
             Assert.Equal(0, Share(Cover, Color.White, 100, 500))
+            ' Centred, as the line is by default.
+            Dim Columns As IEnumerable(Of Integer) = Enumerable.Range(0, 500).Where(Function(X) Enumerable.Range(30, 60).Any(Function(Y) Near(Color.White, Cover.GetPixel(X, Y), 40)))
+            Assert.InRange(Columns.Min + Columns.Max, 490, 510)
         End Using
     End Sub
 

@@ -94,4 +94,26 @@ Public Class SlideBoxTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub TranslucentPanelsShowTheWallpaperTinted()
+        Using Wallpaper As New Bitmap(8, 8), Window As New Form With {.ShowInTaskbar = False}
+            Using G As Graphics = Graphics.FromImage(Wallpaper)
+                G.Clear(Color.Red)
+            End Using
+            Window.BackgroundImage = Wallpaper
+            Dim Box As SlideBox = NewBox(Window)
+            Box.Translucent = True
+            Box.Panels(0).BackColor = Color.Blue
+            For Each Opacity As Integer In {0, 50, 100, -1}
+                ' -1 stands for no wallpaper at all, which leaves the plain colour.
+                If Opacity < 0 Then Window.BackgroundImage = Nothing Else Box.Opacity = Opacity
+                Dim Tint As Integer = If(Opacity < 0, 100, Opacity)
+                Using Picture As New Bitmap(40, 30)
+                    Box.Panels(0).DrawToBitmap(Picture, New Rectangle(0, 0, 40, 30))
+                    Assert.True(Near(Color.FromArgb(CInt(255 - 2.55 * Tint), 0, CInt(2.55 * Tint)), Picture.GetPixel(10, 10), 3))
+                End Using
+            Next
+        End Using
+    End Sub
+
 End Class
