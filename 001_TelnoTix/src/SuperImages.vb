@@ -34,7 +34,7 @@ Public Module SuperImages
     ''' <summary>A new image of Bottom's size: Bottom, with Top laid over it by Mode. Bottom shows
     ''' through Top's transparent parts.</summary>
     Public Function Flatten(Top As Image, Bottom As Image, Mode As ImageScaleCalculator.Modes) As Bitmap
-        Dim Result As Bitmap = Stretch(Bottom, Bottom.Size)
+        Dim Result As New Bitmap(Bottom)
         Using G As Graphics = Graphics.FromImage(Result)
             DrawLaidOut(G, Top, Bottom.Size, Mode)
         End Using
