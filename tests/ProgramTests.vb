@@ -102,6 +102,19 @@ Public Class ProgramTests
                 Assert.True(Near(Color.Red, Cover.GetPixel(250, 250), 20))
             End Using
         Next
+
+        ' Run again: the new photo is used, not the cover written before, and a cover that can't
+        ' be saved is skipped without ending the run.
+        SolidImage(Path.Combine(Largest, "large.bmp"), 80, 80, Color.Lime)
+        Dim Unsaved As String = Path.Combine(Artist, "Unsaved")
+        Directory.CreateDirectory(Path.Combine(Unsaved, "Cover.jpg"))
+        SolidImage(Path.Combine(Unsaved, "photo.bmp"), 40, 40, Color.Blue)
+        Result = Run("-Reset", "-Batch=" & Artist)
+        Assert.Contains("2 written, 2 skipped.", Result.Output)
+        Assert.Contains("Couldn't save the cover in Unsaved", Result.Errors)
+        Using Cover As New Bitmap(Path.Combine(Largest, "Cover.jpg"))
+            Assert.True(Near(Color.Lime, Cover.GetPixel(250, 250), 20))
+        End Using
         Dim Unusable As String = NewFolder()
         Directory.CreateDirectory(Path.Combine(Unusable, "No Photo"))
         Assert.Equal(1, Run("-Reset", "-Batch=" & Unusable).Code)

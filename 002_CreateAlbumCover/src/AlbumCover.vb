@@ -299,6 +299,7 @@ Public Class AlbumCover
             _SourceImage = Nothing
             _BackdropImage?.Dispose()
             _BackdropImage = Nothing
+            BackgroundImage?.Dispose()
         End If
         MyBase.Dispose(disposing)
     End Sub

@@ -270,7 +270,7 @@ Public Class Frame
         Dim Skipped As Integer = 0
         ' Only the immediate subfolders are albums; deeper folders aren't searched.
         For Each Album As IO.DirectoryInfo In New IO.DirectoryInfo(FolderPath).EnumerateDirectories
-            ' A save that throws inside DesignCover is not caught here and ends the run.
+            ' A save that fails inside DesignCover has already complained, and counts as skipped.
             If DesignCover(Album) Then
                 Written += 1
                 Console.WriteLine($"Wrote {IO.Path.Combine(Album.FullName, CoverFileName)}")
@@ -676,7 +676,7 @@ Public Class Frame
             Dim Written As Integer = 0
             Dim Skipped As New List(Of String)
             Cursor = Cursors.WaitCursor
-            ' Finally restores the cursor even if a save throws part way through.
+            ' Finally restores the cursor even if something throws part way through.
             Try
                 For Each Album As IO.DirectoryInfo In Albums
                     If DesignCover(Album) Then
@@ -704,7 +704,7 @@ Public Class Frame
     Private Shared ReadOnly YearPrefix As New System.Text.RegularExpressions.Regex("^\s*\d{4}\s*-\s*")
 
     ''' <summary>Designs a Cover for one album, and saves it there.</summary>
-    ''' <returns>True if a cover was written; False if there is no usable photo in the folder.</returns>
+    ''' <returns>True if a cover was written; False if there is no usable photo in the folder, or the cover couldn't be saved.</returns>
     ''' <remarks>The album's parent folder gives the artist; the album's own name, less any year prefix, gives the title.</remarks>
     Private Function DesignCover(Album As IO.DirectoryInfo) As Boolean
         Dim Photo As IO.FileInfo = PhotoIn(Album)
@@ -720,16 +720,22 @@ Public Class Frame
         Application.DoEvents     ' and repaint everything else while we wait on the disk
         ' The file is always named Cover.jpg, whatever format the Save dialog last used, and an
         ' existing one is replaced.
-        Cover.SaveTo(IO.Path.Combine(Album.FullName, CoverFileName))
+        Try
+            Cover.SaveTo(IO.Path.Combine(Album.FullName, CoverFileName))
+        Catch Found As Exception
+            Complain($"Couldn't save the cover in {Album.Name}: {Found.Message}", MessageBoxIcon.Error)
+            Return False
+        End Try
         Return True
     End Function
 
     ''' <summary>The photo a cover should be built from, if there is one.</summary>
     ''' <remarks>An image named cover, folder, or front is taken as the photo. Otherwise
-    ''' we go with the largest image in the folder, since that's the likeliest to be a real cover.</remarks>
+    ''' we go with the largest image in the folder, since that's the likeliest to be a real cover.
+    ''' A cover written by an earlier batch is never taken as the photo.</remarks>
     Private Shared Function PhotoIn(Album As IO.DirectoryInfo) As IO.FileInfo
         Dim Images As List(Of IO.FileInfo) = Album.EnumerateFiles.Where(
-            Function(F) IsImage(F)).ToList
+            Function(F) IsImage(F) AndAlso LCase(F.Name) <> LCase(CoverFileName)).ToList
         ' Returning here also keeps First below from throwing on an empty list.
         If Images.Count = 0 Then Return Nothing
         ' The first of these base names found wins, matched without regard to case, so "Cover.PNG"
