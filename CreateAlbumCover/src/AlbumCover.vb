@@ -154,9 +154,9 @@ Public Class AlbumCover
     Private Sub Rebuild()
         ' The old background is detached before it is disposed, so the control never paints a
         ' disposed image.
-        Dim PriorPhoto As Image = BackgroundImage
+        Dim PriorBackground As Image = BackgroundImage
         BackgroundImage = Nothing
-        PriorPhoto?.Dispose()
+        PriorBackground?.Dispose()
 
         ' With no photo, no backdrop is drawn either, and only BackColor shows.
         If _SourceImage Is Nothing Then
@@ -193,7 +193,7 @@ Public Class AlbumCover
     Private Shared Sub ShadeFromTop(Layer As Image, Strength As Integer)
         ' The wash spans the full layer height, fading from Shade at the top to transparent at
         ' the bottom.
-        Dim TopHalf As New Rectangle(0, 0, Layer.Width, Layer.Height)
+        Dim Whole As New Rectangle(0, 0, Layer.Width, Layer.Height)
         ' For example, Strength 40 gives alpha 102, Strength 50 gives 128 (CInt rounds 127.5
         ' to even), and Strength 100 gives 255.
         Dim Shade As Color = Color.FromArgb(CInt(255 * Strength / 100.0), Color.Black)
@@ -201,8 +201,8 @@ Public Class AlbumCover
         Using g As Graphics = Graphics.FromImage(Layer)
             ' The brush rectangle is one pixel larger than the fill, so the gradient's
             ' wrap-around never tints the edge rows.
-            Using Wash As New Drawing2D.LinearGradientBrush(Rectangle.Inflate(TopHalf, 1, 1), Shade, Color.Transparent, Drawing2D.LinearGradientMode.Vertical)
-                g.FillRectangle(Wash, TopHalf)
+            Using Wash As New Drawing2D.LinearGradientBrush(Rectangle.Inflate(Whole, 1, 1), Shade, Color.Transparent, Drawing2D.LinearGradientMode.Vertical)
+                g.FillRectangle(Wash, Whole)
             End Using
         End Using
     End Sub

@@ -602,7 +602,7 @@ Public Class Frame
         Return $"#{Shade.R:X2}{Shade.G:X2}{Shade.B:X2}"
     End Function
 
-#End Region   ' Photo layout
+#End Region   ' Photo and backdrop layout
 
 #Region "Save"
 
@@ -741,8 +741,7 @@ Public Class Frame
         ' The first of these base names found wins, matched without regard to case, so "Cover.PNG"
         ' beats "folder.jpg".
         For Each Name As String In {"cover", "folder", "front"}
-            Dim KnownName As String = Name
-            Dim Found As IO.FileInfo = Images.FirstOrDefault(Function(F) LCase(BaseName(F)) = KnownName)
+            Dim Found As IO.FileInfo = Images.FirstOrDefault(Function(F) LCase(BaseName(F)) = Name)
             If Found IsNot Nothing Then Return Found
         Next
         ' Length is the size in bytes. OrderByDescending keeps ties in enumeration order, so the
